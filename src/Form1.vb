@@ -9,7 +9,11 @@ Public Class Form1
 
     Private Sub btnIncluirPagamento_Click(sender As Object, e As EventArgs) Handles btnIncluirPagamento.Click
 
-        Dim valor As Double = Convert.ToDouble(txtValor.Text)
+        Dim valor As Double
+        If Not Double.TryParse(txtValor.Text, valor) Then
+            lsbResultado.Items.Add("Valor inválido : " & txtValor.Text)
+            Exit Sub
+        End If
         Using ctx = New CadastroEntities
             Dim stringDeComando =
             "insert into Pagamentos(valor, vendedor)" & vbCrLf & "values (@valor, @vendedor)"

@@ -66,7 +66,7 @@ Public Class ProgramJobsTests
     Public Sub IncluirPagamentoWithoutValorStoresNothing()
         Dim form = FormOnEmptyTable()
         form.txtVendedor.Text = "Dell"
-        Assert.Throws(Of FormatException)(Sub() form.btnIncluirPagamento.PerformClick())
+        Assert.Equal({"Valor inválido : "}, Click(form, form.btnIncluirPagamento))
         Assert.Empty(StoredPayments())
     End Sub
 
